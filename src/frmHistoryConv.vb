@@ -225,7 +225,7 @@ Public Class frmHistoryConv
 
                 End If
             Catch ex As Exception
-
+                Throw
             End Try
 
             ' myMonth is a string, so this converts implicitly, and "06" becomes "5".
@@ -257,7 +257,17 @@ Public Class frmHistoryConv
         ' The setup entry is looked up by the numeric value of the business code. kSetup11 = "Y"
         ' routes the run to HistoryAdd_Han.
         Dim Hanbang = (WKSREC(Val(velSaup)).kSetup11 = "Y")
-        Call Conv(Sym, Eym, velSaup, Hanbang, sChart, eChart)
+        ' Conv lets the form handle input, so the button stays off until it returns.
+        btnConv.Enabled = False
+        Try
+            Call Conv(Sym, Eym, velSaup, Hanbang, sChart, eChart)
+        Catch ex As Exception
+            ' A month that failed is told, and the run is not reported as completed.
+            Msg(ex.Message)
+            Exit Sub
+        Finally
+            btnConv.Enabled = True
+        End Try
 
         Msg("변환이 완료되었습니다.")
     End Sub

@@ -46,14 +46,21 @@ Module modHistoryConv
                             .JItem.Weibgu = I
                             .JItem.DName = "jr"
 
-                            .Conv(Args(1), Args(2), doc, chk1, Nothing, Nothing)
+                            ' A failed run is told and fails the exit status; the other runs go on.
+                            Try
+                                .Conv(Args(1), Args(2), doc, chk1, Nothing, Nothing)
+                            Catch ex As Exception
+                                Console.Error.WriteLine(doc & " : " & ex.Message)
+                                Environment.ExitCode = 1
+                            End Try
                         End With
 
                     Next
                 Next
 
             Catch ex As Exception
-
+                Console.Error.WriteLine(ex.Message)
+                Environment.ExitCode = 1
             End Try
 
         End If

@@ -45,7 +45,10 @@ Public Class JobTests
         frm.dtpSym.Value = #12/1/2023#
         frm.dtpEym.Value = #1/1/2024#
 
+        ' A second click while the conversion runs starts no other.
+        frm.BeginInvoke(New Action(AddressOf frm.btnConv.PerformClick))
         Assert.Equal({"변환이 완료되었습니다."}, Messages(AddressOf frm.btnConv.PerformClick))
+        Assert.True(frm.btnConv.Enabled)
         Assert.Equal("BP1", Codes(clinic.History("00000001")))
         Assert.Empty(clinic.History("00000002"))
         Assert.Empty(clinic.History("00000003"))
@@ -62,6 +65,9 @@ Public Class JobTests
         Messages(AddressOf frm.btnConv.PerformClick)
         Assert.Equal(1, clinic.History("00000002").Length)
         Assert.Empty(clinic.History("00000005"))
+
+        Exec($"DROP TABLE {clinic.Db}.jy202401", $"CREATE TABLE {clinic.Db}.jy202401 (jy_auto INT)")
+        Assert.NotEqual("변환이 완료되었습니다.", Assert.Single(Messages(AddressOf frm.btnConv.PerformClick)))
         frm.Close()
     End Sub
 
@@ -129,15 +135,19 @@ Public Class JobTests
 
     <Fact>
     Public Sub BatchModeConvertsEveryBusiness()
+        Dim failing As New Business("60", False, "jr202401", "jy202401")
+        Exec($"DROP TABLE {failing.Db}.jy202401", $"CREATE TABLE {failing.Db}.jy202401 (jy_auto INT)")
+        failing.AddVisit(1, "2", "00000004", "20240110")
         Dim clinic As New Business("61", False, "jr202401", "jr202403")
         Dim hanbang As New Business("62", True, "jr202402")
-        SetDoctors("61:01", "62:80")
+        SetDoctors("60:01", "61:01", "62:80")
         clinic.AddVisit(1, "1", "00000001", "20240110")
         clinic.AddVisit(1, "2", "00000002", "20240311")
         hanbang.AddVisit(1, "2", "00000003", "20240212")
 
         Dim program = RunProgram("202401 202403")
         Assert.True(program.WaitForExit(60000))
+        Assert.Equal(1, program.ExitCode)
         Assert.Single(clinic.History("00000001"))
         Assert.Single(clinic.History("00000002"))
         Assert.Single(hanbang.History("00000003"))

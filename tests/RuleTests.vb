@@ -11,6 +11,7 @@ Public Class RuleTests
         clinic.AddPrescription(1, "2", "00000001", "20240110", 2, "P2", notpulv:="1")
         clinic.AddVisit(2, "2", "00000002", "20240111")
         clinic.AddPrescription(2, "2", "00000002", "20240111", 1, "P3")
+        Exec($"ALTER TABLE {clinic.Db}.jy202401 MODIFY jy_ilto DOUBLE NULL", $"UPDATE {clinic.Db}.jy202401 SET jy_ilto = NULL WHERE jy_yscode = 'P3'")
         clinic.AddVisit(3, "2", "00000003", "20240112")
         Dim visit = "'81', '2', '00000001', '11', '1', '20240110'"
         Exec($"INSERT INTO {clinic.Db}.jc202401 (jc_saup, jc_weibgu, jc_chart, jc_yuhyung, jc_jinchal, jc_ymd, jc_chgubun, jc_spcode)

@@ -106,10 +106,10 @@ Namespace Controller
 
             If dt.Rows.Count > 0 Then
                 For Each Row As DataRow In dt.Rows
-                    ' A column absent from the result reads as Nothing, so text fields become ""
-                    ' and the numeric CTypes below give 0.
+                    ' A column absent from the result or NULL reads as Nothing, so text fields
+                    ' become "" and the numeric CTypes below give 0.
                     Dim GetColumn = Function(ByVal Column As String) As Object
-                                        If Row.Table.Columns.Contains(Column) Then Return Row(Column)
+                                        If Row.Table.Columns.Contains(Column) AndAlso Not IsDBNull(Row(Column)) Then Return Row(Column)
                                         Return Nothing
                                     End Function
 
