@@ -90,9 +90,6 @@ Public Class frmHistoryConv
         ' A single business code leaves nothing to choose, so the combo is locked.
         If cmbSaup.Items.Count < 2 Then Me.cmbSaup.Enabled = False
 
-        'select item value        
-        Dim index As String = Me.cmbSaup.SelectedValue
-
         ' The text must match the pickers' yyyy-MM custom format to be accepted.
         dtpSym.Text = Format(Now(), "yyyy-MM")
         dtpEym.Text = Format(Now(), "yyyy-MM")
@@ -121,13 +118,13 @@ Public Class frmHistoryConv
 
     Private Sub txtSChart_Leave(sender As Object, e As EventArgs) Handles txtSChart.Leave
         If Me.txtSChart.Text.Length > 0 Then
-            Dim varchart = Trim(Me.txtSChart.Text)
-            If IsNumeric(varchart) Then
+            Dim sChart = Trim(Me.txtSChart.Text)
+            If IsNumeric(sChart) Then
                 ' Pads numeric charts to eight digits, so "123" becomes "00000123". Range checks
                 ' and jr_chart comparisons are string-based. Non-numeric input is only trimmed.
-                Me.txtSChart.Text = Format(Val(varchart), "00000000")
+                Me.txtSChart.Text = Format(Val(sChart), "00000000")
             Else
-                Me.txtSChart.Text = varchart
+                Me.txtSChart.Text = sChart
             End If
         End If
     End Sub
@@ -139,11 +136,11 @@ Public Class frmHistoryConv
 
     Private Sub txtEChart_Leave(sender As Object, e As EventArgs) Handles txtEChart.Leave
         If Me.txtEChart.Text.Length > 0 Then
-            Dim ss = Trim(Me.txtEChart.Text)
-            If IsNumeric(ss) Then
-                Me.txtEChart.Text = Format(Val(ss), "00000000")
+            Dim eChart = Trim(Me.txtEChart.Text)
+            If IsNumeric(eChart) Then
+                Me.txtEChart.Text = Format(Val(eChart), "00000000")
             Else
-                Me.txtEChart.Text = ss
+                Me.txtEChart.Text = eChart
             End If
         End If
     End Sub
@@ -206,34 +203,30 @@ Public Class frmHistoryConv
             JyTable = "jy" & Cym
             KbTable = "kb" & Cym
 
-            Try
-                ' A month is processed only if its jr table exists. The companion jc/js/jn/jy/kb
-                ' tables for that month are then checked with the extra True argument.
-                If TableExist(myCon, jinTable, DBName, JrTable) Then
-                    Call TableExist(myCon, jinTable, DBName, JcTable, True)
-                    Call TableExist(myCon, jinTable, DBName, JsTable, True)
-                    Call TableExist(myCon, jinTable, DBName, JnTable, True)
-                    Call TableExist(myCon, jinTable, DBName, JyTable, True)
-                    Call TableExist(myCon, jinTable, DBName, KbTable, True)
+            ' A month is processed only if its jr table exists. The companion jc/js/jn/jy/kb
+            ' tables for that month are then checked with the extra True argument.
+            If TableExist(myCon, jinTable, DBName, JrTable) Then
+                Call TableExist(myCon, jinTable, DBName, JcTable, True)
+                Call TableExist(myCon, jinTable, DBName, JsTable, True)
+                Call TableExist(myCon, jinTable, DBName, JnTable, True)
+                Call TableExist(myCon, jinTable, DBName, JyTable, True)
+                Call TableExist(myCon, jinTable, DBName, KbTable, True)
 
-                    If Hanbang = True Then
-                        HistoryAdd_Han(Cym, sChart, eChart)
-                    Else
-                        HistoryAdd(Cym, sChart, eChart)
-                    End If
-
-
+                If Hanbang = True Then
+                    HistoryAdd_Han(Cym, sChart, eChart)
+                Else
+                    HistoryAdd(Cym, sChart, eChart)
                 End If
-            Catch ex As Exception
-                Throw
-            End Try
+
+
+            End If
 
             ' myMonth is a string, so this converts implicitly, and "06" becomes "5".
             ' Format(Val(...)) below pads it back to two digits.
-            myMonth = (myMonth - 1)
+            myMonth = myMonth - 1
             ' Year rollback: 202401 steps to 202312.
             If myMonth < 1 Then
-                myYear = (myYear - 1)
+                myYear = myYear - 1
                 myMonth = 12
             End If
             Cym = Format(Val(myYear), "0000") & Format(Val(myMonth), "00")
@@ -253,14 +246,14 @@ Public Class frmHistoryConv
         Dim Eym = Replace(dtpEym.Text, "-", "")
         Dim sChart = Trim(txtSChart.Text)
         Dim eChart = Trim(txtEChart.Text)
-        Dim velSaup As String = cmbSaup.SelectedValue
+        Dim Saup As String = cmbSaup.SelectedValue
         ' The setup entry is looked up by the numeric value of the business code. kSetup11 = "Y"
         ' routes the run to HistoryAdd_Han.
-        Dim Hanbang = (WKSREC(Val(velSaup)).kSetup11 = "Y")
+        Dim Hanbang = (WKSREC(Val(Saup)).kSetup11 = "Y")
         ' Conv lets the form handle input, so the button stays off until it returns.
         btnConv.Enabled = False
         Try
-            Call Conv(Sym, Eym, velSaup, Hanbang, sChart, eChart)
+            Call Conv(Sym, Eym, Saup, Hanbang, sChart, eChart)
         Catch ex As Exception
             ' A month that failed is told, and the run is not reported as completed.
             Msg(ex.Message)
