@@ -18,7 +18,7 @@ Public Class clsHistoryConv
     Public Function HistoryAdd(Saup As String, Weibgu As String, Symd As String, Eymd As String,
                                Optional ByVal Chart As String = "", Optional ByVal Yuhyung As String = "",
                                Optional ByVal Jinchal As String = "", Optional ByVal Hanbang As Boolean = False) As Boolean
-        Dim sHistoryDir As String = (If(Hanbang, WSREC.MisDir, WSREC.JinryoDir)) + Saup
+        Dim sHistoryDir As String = If(Hanbang, WSREC.MisDir, WSREC.JinryoDir) + Saup
         Dim dtSymd As Date = getDate(Symd, Date.MinValue)
         Dim dtEymd As Date = getDate(Eymd, Date.MinValue)
 
@@ -27,13 +27,13 @@ Public Class clsHistoryConv
             Return False
         End If
 
-        Dim dtmmm As Date = dtSymd '<-- mm
-        Dim sbUniSql As New Text.StringBuilder '<-- UNION All
+        Dim dtMonth As Date = dtSymd
+        Dim sbUniSql As New Text.StringBuilder
         Dim sQry As String
         Dim Tbl As DataTable
         Dim TableName As String
         Do
-            TableName = String.Format("jr{0:yyyyMM}", dtmmm)
+            TableName = String.Format("jr{0:yyyyMM}", dtMonth)
             If TableExists(sHistoryDir, TableName) Then
                 ' UNION ALL goes only between SELECTs, never before the first.
                 If Not sbUniSql.ToString = "" Then
@@ -59,8 +59,8 @@ Public Class clsHistoryConv
                 End If
                 sbUniSql.AppendLine(sQry)
             End If
-            dtmmm = dtmmm.AddMonths(1)
-        Loop While dtmmm.ToString("yyyyMM") <= dtEymd.ToString("yyyyMM")
+            dtMonth = dtMonth.AddMonths(1)
+        Loop While dtMonth.ToString("yyyyMM") <= dtEymd.ToString("yyyyMM")
 
         If sbUniSql.ToString = "" Then
             Return False
@@ -70,14 +70,14 @@ Public Class clsHistoryConv
         Tbl = My_SELECT(myCon, sQry, sHistoryDir)
 
         If Tbl.Rows.Count > 0 Then
-            Dim othChart As String = ""
+            Dim prevChart As String = ""
             For Each item As DataRow In Tbl.Rows
                 Dim ChartNo As String = Trim(item("jr_chart") & "")
                 ' Rows arrive sorted by jr_chart, so each patient's rows are contiguous and True
                 ' is passed only on the first row of each chart number, including the first row
                 ' unless its chart is blank.
-                HistoryInsert(item, Hanbang, othChart <> ChartNo)
-                othChart = ChartNo
+                HistoryInsert(item, Hanbang, prevChart <> ChartNo)
+                prevChart = ChartNo
             Next
         End If
 
@@ -96,8 +96,8 @@ Public Class clsHistoryConv
         Return Value.Replace("\", "\\").Replace("'", "''")
     End Function
 
-    Public Shared Sub HistoryInsert(dRr As DataRow, Hanbang As Boolean, Optional HistoryTableCreate As Boolean = True)
-        Dim jrModel As New JrModel(dRr, Hanbang)
+    Public Shared Sub HistoryInsert(Row As DataRow, Hanbang As Boolean, Optional HistoryTableCreate As Boolean = True)
+        Dim jrModel As New JrModel(Row, Hanbang)
 
         Dim mkHistory As New MakeHistory(jrModel, Hanbang, HistoryTableCreate)
         mkHistory.Progress()

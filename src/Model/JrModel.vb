@@ -17,17 +17,17 @@ Namespace Model
             ' rather than an error.
             Dim GetColumnValue = Function(ByVal colNm) As Object
                                      If Row.Table.Columns.Contains(colNm) = False Then Return Nothing
-                                     Return (Row(colNm))
+                                     Return Row(colNm)
                                  End Function
 
-            Me.saup = Trim(GetColumnValue($"jr_saup") & "")
-            Me.weibgu = Trim(GetColumnValue($"jr_weibgu") & "")
-            Me.chart = Trim(GetColumnValue($"jr_chart") & "")
-            Me.yuhyung = Trim(GetColumnValue($"jr_yuhyung") & "")
-            Me.jinchal = Trim(GetColumnValue($"jr_jinchal") & "")
-            Me.ymd = Trim(GetColumnValue($"jr_ymd") & "")
-            Me.chojae = Trim(GetColumnValue($"jr_chojae") & "")
-            Me.userName = Trim(GetColumnValue($"jr_username") & "")
+            Me.saup = Trim(GetColumnValue("jr_saup") & "")
+            Me.weibgu = Trim(GetColumnValue("jr_weibgu") & "")
+            Me.chart = Trim(GetColumnValue("jr_chart") & "")
+            Me.yuhyung = Trim(GetColumnValue("jr_yuhyung") & "")
+            Me.jinchal = Trim(GetColumnValue("jr_jinchal") & "")
+            Me.ymd = Trim(GetColumnValue("jr_ymd") & "")
+            Me.chojae = Trim(GetColumnValue("jr_chojae") & "")
+            Me.userName = Trim(GetColumnValue("jr_username") & "")
         End Sub
     End Structure
 End Namespace
