@@ -19,7 +19,7 @@ Namespace Controller
             ' Source rows are read from the per-saup database in dbName, but history rows are
             ' written to WSREC.DBDir.
             ddTbl = HistoryTableNameSeek(jr.chart, hanbang)
-            dbName = (If(hanbang, WSREC.MisDir, WSREC.JinryoDir) + jr.saup)
+            dbName = If(hanbang, WSREC.MisDir, WSREC.JinryoDir) + jr.saup
             skTbl = If(hanbang, "hsk", "sk")
         End Sub
 
@@ -187,7 +187,7 @@ Namespace Controller
 					dd_hcode, dd_mcode, dd_seq, dd_mcseq, 
 					dd_etc1, dd_etc2, dd_etc3, dd_etc4
 					) VALUES "
-                    sql += String.Join(",", insertQryList.ToArray)
+                    sql += String.Join(",", insertQryList)
                 Else
                     sql = $"
 					REPLACE INTO {ddTbl}(
@@ -199,7 +199,7 @@ Namespace Controller
 					dd_secode, dd_chim, dd_hyul1, dd_hyul2, dd_hyul3,
 					dd_etc1, dd_etc2, dd_etc3, dd_etc4
 					) VALUES "
-                    sql += String.Join(",", insertQryList.ToArray)
+                    sql += String.Join(",", insertQryList)
                 End If
 
                 My_EXECUTE(myCon, sql, WSREC.DBDir)
@@ -251,7 +251,7 @@ Namespace Controller
 				dd_myung, dd_ilto, dd_haesu, dd_chongto, dd_yongbup,
 				dd_gupyeo, dd_yewe, dd_gyobu, dd_username 
 				) VALUES "
-                sql += String.Join(",", insertQryList.ToArray)
+                sql += String.Join(",", insertQryList)
 
                 My_EXECUTE(myCon, sql, WSREC.DBDir)
                 insertQryList.Clear()
@@ -289,7 +289,7 @@ Namespace Controller
                     Dim username = SqlEsc(Trim(dr("js_username") & ""))
                     Dim kwamok = SqlEsc(Trim(dr("js_kwamok") & ""))
                     Dim result = SqlEsc(Trim(dr("js_result") & ""))
-                    Dim lstSanghae = SqlEsc(Trim(dr("js_sanghae") & ""))
+                    Dim sanghae = SqlEsc(Trim(dr("js_sanghae") & ""))
 
                     ' When no name was stored, the newest sk entry dated on or before the visit is
                     ' used; if none is found the name stays empty.
@@ -314,7 +314,7 @@ Namespace Controller
 					'" + SqlEsc(jr.saup) + "', '" + SqlEsc(jr.weibgu) + "', '" + SqlEsc(jr.chart) + "', '" + SqlEsc(jr.yuhyung) + "', '" + SqlEsc(jr.jinchal) + "', 
 					'" + SqlEsc(jr.ymd) + "', " & dup & ", '" + SqlEsc(jr.chojae) + "', 'C', '" + sk_code + "',
 					'" + sk_kormyung + "', '" + SqlEsc(Left(jr.ymd, 6)) + "', '" + SqlEsc(Right(jr.ymd, 2)) + "', '" + kwamok + "', '" + result + "',
-					'" + lstSanghae + "', '', '" + part + "', '" + username + "', '" + specialCode + "' 
+					'" + sanghae + "', '', '" + part + "', '" + username + "', '" + specialCode + "' 
 					) "
                     )
                 Next
@@ -326,7 +326,7 @@ Namespace Controller
 				dd_myung, dd_ilto, dd_haesu, dd_chongto, dd_yongbup,
 				dd_gupyeo, dd_yewe, dd_gyobu, dd_username, dd_chamgo
 				) VALUES "
-                sql += String.Join(",", insertQryList.ToArray)
+                sql += String.Join(",", insertQryList)
 
                 My_EXECUTE(myCon, sql, WSREC.DBDir)
                 insertQryList.Clear()
